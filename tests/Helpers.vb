@@ -1,0 +1,59 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+
+' The forms share one UI loop and the program-wide values, so the tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Shared steps: the INI file, the main window as Main starts it, the UI loop, modal dialogs.
+''' </summary>
+Public Module Helpers
+
+    Public ReadOnly Enc As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
+    Public ReadOnly AppFolder As String = Path.GetDirectoryName(GetType(frmWxMcliPda).Assembly.Location)
+    Public ReadOnly IniFile As String = Path.Combine(AppFolder, "WxMcliPda.ini")
+
+    ''' <summary>
+    ''' Writes the [Settings] lines to the INI file, then starts the main window as Main does.
+    ''' </summary>
+    Public Function StartMain(ByVal ParamArray Lines() As String) As frmWxMcliPda
+        File.WriteAllLines(IniFile, New String() {"[Settings]"}.Concat(Lines))
+        Dim fMain As New frmWxMcliPda
+        fMain.Show()
+        Return fMain
+    End Function
+
+    ''' <summary>
+    ''' Runs the UI loop until the condition holds, ten seconds at the most.
+    ''' </summary>
+    Public Sub WaitFor(ByVal Condition As Func(Of Boolean))
+        Dim dEnd As Date = Now.AddSeconds(10)
+        While Not Condition() AndAlso Now < dEnd
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+        Assert.True(Condition())
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action on the form of type T once it shows, as inside a modal dialog.
+    ''' </summary>
+    Public Sub WhenShown(Of T As Form)(ByVal Action As Action(Of T))
+        Dim timWait As New Timer With {.Interval = 50}
+        AddHandler timWait.Tick,
+            Sub()
+                Dim fShown As T = Application.OpenForms.OfType(Of T).FirstOrDefault
+                If Not fShown Is Nothing AndAlso fShown.Visible Then
+                    timWait.Stop()
+                    Action(fShown)
+                End If
+            End Sub
+        timWait.Start()
+    End Sub
+
+    Public Function Pixel(ByVal Image As Image) As Integer
+        Return CType(Image, Bitmap).GetPixel(8, 8).ToArgb
+    End Function
+
+End Module
