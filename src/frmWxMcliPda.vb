@@ -14,7 +14,7 @@ Public Class frmWxMcliPda
 
     End Sub
 
-    Public WithEvents WinSock As SocketsClient
+    Public WithEvents WinSock As New SocketsClient
 
     Dim wxLastType As Integer = 0
     Public WxThreadPassData As String

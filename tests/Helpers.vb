@@ -57,3 +57,25 @@ Public Module Helpers
     End Function
 
 End Module
+
+''' <summary>
+''' Closes what a test left open: the main window through Options > Exit, then the other forms.
+''' </summary>
+Public MustInherit Class UiTest
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not fMainForm Is Nothing AndAlso Not fMainForm.IsDisposed Then
+            ' The form's timers outlive it here, where no process ends with the window.
+            For Each timStop As Timer In {fMainForm.timKeepAlive, fMainForm.timTcpTimer, fMainForm.timSoundAlarm, fMainForm.timActiveAlarm}
+                timStop.Enabled = False
+            Next
+            fMainForm.mnuExit.PerformClick()
+        End If
+        For Each fOpen As Form In Application.OpenForms.Cast(Of Form).ToArray
+            fOpen.Close()
+        Next
+        fRequest = Nothing
+    End Sub
+
+End Class
