@@ -187,7 +187,7 @@ Partial Public Class frmSettings
 			.Filter = "(Wave *.wav)|*.wav|(All *.*)|*.*"
 			.FileName = ""
             ' Starts in the Sounds folder next to the running assembly.
-            .InitialDirectory = System.IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.GetName().CodeBase) & "\Sounds\"
+            .InitialDirectory = System.IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location) & "\Sounds\"
             wsResult = .ShowDialog()
         End With
 

@@ -290,10 +290,10 @@ procMessage_Error:
         If wxType(paSound).atAwipsWave = True Then
             paAFOS = Trim(paAFOS)
 
-            If System.IO.File.Exists(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase) & "\Sounds\" & paAFOS & ".wav") Then
-                wxPathSound = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase) & "\Sounds\" & paAFOS & ".wav"
-            ElseIf System.IO.File.Exists(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase) & "\Sounds\" & Strings.Left(paAFOS, 3) & ".wav") Then
-                wxPathSound = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase) & "\Sounds\" & Strings.Left(paAFOS, 3) & ".wav"
+            If System.IO.File.Exists(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\Sounds\" & paAFOS & ".wav") Then
+                wxPathSound = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\Sounds\" & paAFOS & ".wav"
+            ElseIf System.IO.File.Exists(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\Sounds\" & Strings.Left(paAFOS, 3) & ".wav") Then
+                wxPathSound = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\Sounds\" & Strings.Left(paAFOS, 3) & ".wav"
             End If
         End If
 
@@ -340,7 +340,7 @@ procMessage_Error:
         For Cntr As Integer = 1 To 20
             Dim wxSoundDetail() As String
             With wxType(Cntr)
-                wxSoundDetail = Split(iniFile.GetSetting("WxMcliPda", "Settings", "Alarm Type " & Cntr, System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase) & "\Sounds\Klaxon.wav|Once|1|0|-16776961|-1|0"), "|")
+                wxSoundDetail = Split(iniFile.GetSetting("WxMcliPda", "Settings", "Alarm Type " & Cntr, System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\Sounds\Klaxon.wav|Once|1|0|-16776961|-1|0"), "|")
                 .atWave = wxSoundDetail(0)
                 .atStyle = wxSoundDetail(1)
                 .atPopUp = CBool(wxSoundDetail(2))

@@ -51,4 +51,30 @@ Public Structure wxActiveAlarms
     Public aaExpireDate As Date
     Public aaType As Integer
     Public aaText As String
+
+    ' The Alarms window's columns; its grid binds properties, not fields.
+    Public ReadOnly Property gaDescription() As String
+        Get
+            Return aaAFOSDesc
+        End Get
+    End Property
+
+    Public ReadOnly Property gaCounties() As String
+        Get
+            Return Join(aaCounty, ", ")
+        End Get
+    End Property
+
+    Public ReadOnly Property gaExpires() As String
+        Get
+            Return Format(aaExpireDate, "g")
+        End Get
+    End Property
+
+    ' Minutes from now until the expiry.
+    Public ReadOnly Property gaTimeLeft() As String
+        Get
+            Return DateDiff(DateInterval.Minute, Now, aaExpireDate) & " min"
+        End Get
+    End Property
 End Structure

@@ -25,6 +25,17 @@ Public Module Helpers
     End Function
 
     ''' <summary>
+    ''' Starts the main window on the server's port and connects through Options > Connect.
+    ''' </summary>
+    Public Function ConnectMain(ByVal Server As FakeServer, ByVal ParamArray Lines() As String) As frmWxMcliPda
+        Dim fMain As frmWxMcliPda = StartMain(New String() {"TCPPort=" & Server.Port}.Concat(Lines).ToArray)
+        fMain.mnuConnect.PerformClick()
+        Server.Accept()
+        WaitFor(Function() fMain.txtAFOSDesc.Text = "Connected")
+        Return fMain
+    End Function
+
+    ''' <summary>
     ''' Runs the UI loop until the condition holds, ten seconds at the most.
     ''' </summary>
     Public Sub WaitFor(ByVal Condition As Func(Of Boolean))
@@ -50,6 +61,14 @@ Public Module Helpers
                 End If
             End Sub
         timWait.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Clicks the control at the point: the pointer moves there, then the control's Click is raised.
+    ''' </summary>
+    Public Sub ClickAt(ByVal Ctl As Control, ByVal At As Point)
+        Cursor.Position = Ctl.PointToScreen(At)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl, {EventArgs.Empty})
     End Sub
 
     Public Function Pixel(ByVal Image As Image) As Integer

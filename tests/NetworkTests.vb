@@ -1,14 +1,6 @@
 Public Class NetworkTests
     Inherits UiTest
 
-    Private Function Connect(ByVal lServer As FakeServer, ByVal ParamArray Lines() As String) As frmWxMcliPda
-        Dim fMain As frmWxMcliPda = StartMain(New String() {"TCPPort=" & lServer.Port}.Concat(Lines).ToArray)
-        fMain.mnuConnect.PerformClick()
-        lServer.Accept()
-        WaitFor(Function() fMain.txtAFOSDesc.Text = "Connected")
-        Return fMain
-    End Function
-
     <Fact>
     Public Sub ConnectSendsHandshakeThenKeepAlives()
         Dim lServer As New FakeServer
@@ -28,7 +20,7 @@ Public Class NetworkTests
     <Fact>
     Public Sub ProductsShowNewestFirstUnderLabels()
         Dim lServer As New FakeServer
-        Dim fMain As frmWxMcliPda = Connect(lServer)
+        Dim fMain As frmWxMcliPda = ConnectMain(lServer)
         Dim sFirst As String = FakeServer.Rec("M", 0, "ZFPEWX", "Desc A", "Line A   " & vbCrLf & vbCrLf)
         Dim sLabel As String = New String(Chr(151), 12) & Chr(183) & "Desc A" & Chr(183) & New String(Chr(151), 12)
 
@@ -76,7 +68,7 @@ Public Class NetworkTests
     <Fact>
     Public Sub RecentListsCodesNewestFirstAndRequestsThePick()
         Dim lServer As New FakeServer
-        Dim fMain As frmWxMcliPda = Connect(lServer)
+        Dim fMain As frmWxMcliPda = ConnectMain(lServer)
         Dim sFrames As String = ""
 
         For iCode As Integer = 1 To 42
@@ -100,7 +92,7 @@ Public Class NetworkTests
     Public Sub ServerLossLogsAndRetriesTurnAboutWithBackup()
         Dim lPrimary As New FakeServer
         Dim lBackup As New FakeServer
-        Dim fMain As frmWxMcliPda = Connect(lPrimary, "TCPAddressBackup=localhost", "TCPPortBackup=" & lBackup.Port)
+        Dim fMain As frmWxMcliPda = ConnectMain(lPrimary, "TCPAddressBackup=localhost", "TCPPortBackup=" & lBackup.Port)
 
         lPrimary.Client.Close()
         WaitFor(Function() fMain.txtAFOSDesc.Text = "Disconnected")

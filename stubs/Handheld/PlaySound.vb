@@ -21,6 +21,8 @@ Public Module PlaySoundApi
         Console.Error.WriteLine("PlaySound: " & pszSound & If(bLoop, " (loop)", " (once)"))
         Try
             wsPlayer = New System.Media.SoundPlayer(pszSound)
+            ' Loads here, so a missing file fails in this call and not on the player's thread.
+            wsPlayer.Load()
             If bLoop Then
                 wsPlayer.PlayLooping()
             Else

@@ -36,11 +36,12 @@ Module MessageServer
         lAccept.IsBackground = True
         lAccept.Start()
 
-        ' A file is taken once it has been left unchanged for a second, so it is read whole.
+        ' A file is taken once it has been left unchanged for a second, so it is read whole; one
+        ' written again later is taken again.
         Do
             For Each sFile As String In Directory.GetFiles(args(1)).OrderBy(Function(f) File.GetLastWriteTimeUtc(f))
-                If Not lSeen.Contains(sFile) AndAlso File.GetLastWriteTimeUtc(sFile) < Date.UtcNow.AddSeconds(-1) Then
-                    lSeen.Add(sFile)
+                Dim dWritten As Date = File.GetLastWriteTimeUtc(sFile)
+                If dWritten < Date.UtcNow.AddSeconds(-1) AndAlso lSeen.Add(sFile & "|" & dWritten.Ticks) Then
                     Console.WriteLine("Product: " & Path.GetFileName(sFile))
                     Broadcast(ReadProduct(sFile))
                 End If
