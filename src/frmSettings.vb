@@ -164,7 +164,7 @@ Partial Public Class frmSettings
         wsTempType(i).atColorBack = b_Color.ToArgb
         b_Color = lblFore.BackColor
         wsTempType(i).atColorFore = b_Color.ToArgb
-		wsLastType = CInt(txtType.Text)
+		wsLastType = CInt(txtType.Value)
 
 		'   Grab data from wsTempType and fill Forms
 		ilCurrentType = wsLastType
