@@ -64,13 +64,14 @@ Public Class SocketsClient
 
         Try
             lSocket.Connect(Address, Port)
-            If Not lSocket Is wsSocket Then Exit Sub
+            If Not lSocket Is wsSocket Then lSocket.Close() : Exit Sub
             RaiseEvent onConnect()
 
-            ' Each chunk is raised as it arrives; the form puts the frames together.
+            ' Each chunk is raised as it arrives; the form puts the frames together. A socket that
+            ' another Connect replaced stops here.
             lCount = lSocket.Receive(lBuffer)
-            While lCount > 0
-                If lSocket Is wsSocket Then RaiseEvent onDataArrival(wsEncoding.GetString(lBuffer, 0, lCount), lCount)
+            While lCount > 0 AndAlso lSocket Is wsSocket
+                RaiseEvent onDataArrival(wsEncoding.GetString(lBuffer, 0, lCount), lCount)
                 lCount = lSocket.Receive(lBuffer)
             End While
             If EndSocket(lSocket) Then RaiseEvent onDisconnect()
