@@ -65,6 +65,7 @@ Public Class frmWxMcliPda
             .SelectionStart = 0
             .SelectedText = "Connecting to Host" & vbCrLf
             .SelectionStart = 0
+            .Invalidate()
         End With
 
         ' At the first connect no server is chosen yet, so the primary is used.
@@ -199,6 +200,8 @@ connectEvteZo_Error:
             .SelectionStart = 0
             .SelectedText = wxData & Chr(13) & Chr(10)
             .SelectionStart = 0
+            ' Under Mono an insert at the top repaints only the new lines; this repaints the rest.
+            .Invalidate()
         End With
 
         ' Keeps the newest 64000 characters, below the box's MaxLength of 65535.
@@ -598,6 +601,7 @@ WinSock_onDataArrival_Error:
                 .SelectionStart = 0
                 .SelectedText = WxThreadPassError & vbCrLf
                 .SelectionStart = 0
+                .Invalidate()
             End With
             WxThreadPassError = String.Empty
 
