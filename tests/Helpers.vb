@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 
 ' The forms share one UI loop and the program-wide values, so the tests run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>

@@ -26,7 +26,7 @@ Public Class NetworkTests
 
         ' One record split over two arrivals, then two frames in one arrival.
         lServer.Send(sFirst.Substring(0, 10))
-        WaitFor(Function() True)
+        Threading.Thread.Sleep(200)
         lServer.Send(sFirst.Substring(10) & FakeServer.Rec("M", 0, "RWRTX", "Desc B", "Line B") & "Plain" & Chr(250))
         WaitFor(Function() fMain.rtxtMessage.Text.StartsWith("Plain"))
 
