@@ -62,10 +62,12 @@ Module MessageServer
         For iField As Integer = 0 To 11
             sFields(iField) = ""
         Next
-        While iLine < sLines.Length AndAlso sLines(iLine).Contains(":") AndAlso Array.IndexOf(wsHeader, sLines(iLine).Split(":"c)(0).Trim) >= 0
-            sFields(Array.IndexOf(wsHeader, sLines(iLine).Split(":"c)(0).Trim) + 1) = sLines(iLine).Substring(sLines(iLine).IndexOf(":"c) + 1).Trim
+        Do While iLine < sLines.Length AndAlso sLines(iLine).Contains(":")
+            Dim iHeader As Integer = Array.IndexOf(wsHeader, sLines(iLine).Split(":"c)(0).Trim)
+            If iHeader < 0 Then Exit Do
+            sFields(iHeader + 1) = sLines(iLine).Substring(sLines(iLine).IndexOf(":"c) + 1).Trim
             iLine += 1
-        End While
+        Loop
         If iLine = 0 Then Return String.Join(vbCrLf, sLines) & Chr(250)
 
         If iLine < sLines.Length AndAlso sLines(iLine).Trim.Length = 0 Then iLine += 1
