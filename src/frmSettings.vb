@@ -82,6 +82,14 @@ Partial Public Class frmSettings
 
 		Dim iCurrentType As Integer
 		Dim b_Color As System.Drawing.Color
+		Dim ilNumber As Integer
+		Dim slNumber As Single
+
+		' Nothing is written unless the port, client and font size boxes hold numbers.
+		If Not (Integer.TryParse(txtTcpPort.Text, ilNumber) And Integer.TryParse(txtTcpPortBackup.Text, ilNumber) And Integer.TryParse(cmbClientId.Text, ilNumber) And Single.TryParse(cmbFontSize.Text, slNumber)) Then
+			MsgBox("Tcp Port, Client Id and Font Size must be numbers.", MsgBoxStyle.Exclamation, "Settings")
+			Exit Sub
+		End If
 
 		ilConfig = New WxIni
 
@@ -126,8 +134,7 @@ Partial Public Class frmSettings
 
 		wxCurrentAddress = String.Empty
 		gblTCPAddress = txtTcpAddress.Text
-		' The file is already written at this point; CInt and CSng need numeric text in the port,
-		' client and font size boxes.
+		' The port, client and font size boxes were checked above, so CInt and CSng succeed.
 		gblTCPPort = CInt(txtTcpPort.Text)
 		gblTCPAddressBackup = txtTcpAddressBackup.Text
 		gblTCPPortBackup = CInt(txtTcpPortBackup.Text)

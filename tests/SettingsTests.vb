@@ -68,6 +68,42 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub SaveWithABoxThatIsNoNumberWritesNothingAndStaysOpen()
+        Dim fMain As frmWxMcliPda = StartMain("TCPPort=9600")
+        Dim sBefore As String = File.ReadAllText(IniFile)
+        Dim sShown As New List(Of String)
+
+        WhenShown(Of frmSettings)(
+            Sub(f)
+                For Each ctlBox As Control In {f.txtTcpPort, f.txtTcpPortBackup, f.cmbClientId, f.cmbFontSize}
+                    Dim sOld As String = ctlBox.Text
+                    ctlBox.Text = If(ctlBox Is f.txtTcpPort, "", "abc")
+                    ' The message box is closed as soon as it shows, and its caption kept.
+                    Dim timClose As New Timer With {.Interval = 50}
+                    AddHandler timClose.Tick,
+                        Sub()
+                            Dim fBox As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(o) Not TypeOf o Is frmWxMcliPda AndAlso Not TypeOf o Is frmSettings)
+                            If Not fBox Is Nothing Then timClose.Stop() : sShown.Add(fBox.Text) : fBox.Close()
+                        End Sub
+                    timClose.Start()
+                    Try
+                        f.cmdSave.PerformClick()
+                    Catch ex As InvalidCastException
+                        sShown.Add(ex.Message)
+                    End Try
+                    timClose.Stop()
+                    If Not f.Visible Then Exit For
+                    ctlBox.Text = sOld
+                Next
+                f.Close()
+            End Sub)
+        fMain.mnuSettings.PerformClick()
+        Assert.Equal({"Settings", "Settings", "Settings", "Settings"}, sShown)
+        Assert.Equal(sBefore, File.ReadAllText(IniFile))
+        Assert.Equal(9600, gblTCPPort)
+    End Sub
+
+    <Fact>
     Public Sub EachAlarmTypeKeepsItsEditsAndTheMainWindowUsesThem()
         Dim lServer As New FakeServer
         Dim fMain As frmWxMcliPda = ConnectMain(lServer)
