@@ -110,6 +110,7 @@ Public Class frmAlarms
             ' The grid row number indexes wxAlarms directly, so rows must stay in array order.
             aForm.txtBox.Text = wxAlarms(recs.Row).aaText
             aForm.ShowDialog()
+            aForm.Dispose()
             aForm = Nothing
         End If
 

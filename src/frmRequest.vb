@@ -41,6 +41,7 @@ Public Class frmRequest
 
         frmSelect.ShowDialog()
         sGetProduct = frmSelect.SelectedProduct
+        frmSelect.Dispose()
         ' SelectedProduct is empty when the dialog is left with Exit, and then nothing is
         ' requested.
         If sGetProduct.Length > 0 Then

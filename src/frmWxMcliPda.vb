@@ -400,6 +400,7 @@ procMessage_Error:
         settings = New frmSettings
         settings.MyOwner = Me
         settings.ShowDialog()
+        settings.Dispose()
         settings = Nothing
     End Sub
 
@@ -421,6 +422,7 @@ procMessage_Error:
     Private Sub mnuAlarms_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuAlarms.Click
         Dim wxAlarms As New frmAlarms
         wxAlarms.ShowDialog()
+        wxAlarms.Dispose()
     End Sub
 
     Private Sub mnuRequest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRequest.Click
