@@ -31,8 +31,8 @@ Public Class frmWxMcliPda
     ''' Writes the pending product label, then connects to the current server. Any error shows a
     ''' message and retries in 60 seconds through timTcpTimer, which also switches servers.
     ''' </summary>
-    Private Sub connectEvtezo()
-        On Error GoTo connectEvteZo_Error
+    Private Sub connectServer()
+        On Error GoTo connectServer_Error
         timTcpTimer.Enabled = False
 
         If Len(rtxtMessage.Text) > 64000 Then
@@ -59,7 +59,7 @@ Public Class frmWxMcliPda
                 wxLastType = -1
                 wxLastDesc = Nothing
             Else
-                .SelectedText = "".PadLeft(clMaxRecentProducts, Chr(151)) & vbCrLf
+                .SelectedText = "".PadLeft(40, Chr(151)) & vbCrLf
             End If
 
             .SelectionStart = 0
@@ -80,18 +80,16 @@ Public Class frmWxMcliPda
         timTcpTimer.Enabled = False
         Exit Sub
 
-connectEvteZo_Error:
+connectServer_Error:
         MsgBox("connectEvteZo Error-" & Err.Number.ToString & ":" & Err.Description)
         timTcpTimer.Interval = 60000
         timTcpTimer.Enabled = True
     End Sub
 
     Private Sub procMessage(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim paaData As String
         Dim wxAlarmDesc As String
-        Dim wxLastLocation As Integer
+        Dim wxAlarmType As Integer
 
-        paaData = WxThreadPassData
         On Error GoTo procMessage_Error
 
         Dim wxMessageType As String
@@ -101,26 +99,26 @@ connectEvteZo_Error:
         Dim wxDescription As String
         Dim wxData As String
         Dim wxUpdateAlarms As String
-        Dim abvtr As String
+        Dim wxAbbreviation As String
 
-        wxData = paaData
+        wxData = WxThreadPassData
         wxMessageType = Nothing
-        wxLastLocation = 0
+        wxAlarmType = 0
         wxAFOS = Nothing
         wxCounty = Nothing
-        abvtr = Nothing
+        wxAbbreviation = Nothing
         ' A Chr(255) marks a structured record. The first character is dropped and the rest is
-        ' split on Chr(254). Used fields: 0 type, 1 alarm type, 2 AFOS, 3 county, 4 abvtr, 5
+        ' split on Chr(254). Used fields: 0 type, 1 alarm type, 2 AFOS, 3 county, 4 abbreviation, 5
         ' description, 6 expiry, 7 alarm counties, 10 alarm description, 11 text. Fewer than 12
         ' fields raises an error that goes to procMessage_Error.
-        If InStr(paaData, Chr(255)) <> 0 Then
+        If InStr(wxData, Chr(255)) <> 0 Then
             Dim tmpArray() As String
-            tmpArray = Split(Strings.Right(paaData, Len(paaData) - 1), Chr(254))
+            tmpArray = Split(Strings.Right(wxData, Len(wxData) - 1), Chr(254))
             wxMessageType = tmpArray(0)
-            wxLastLocation = CInt(tmpArray(1))
+            wxAlarmType = CInt(tmpArray(1))
             wxAFOS = tmpArray(2)
             wxCounty = tmpArray(3)
-            abvtr = tmpArray(4)
+            wxAbbreviation = tmpArray(4)
             wxDescription = tmpArray(5)
             ' An unparseable expiry leaves wxExpireDate at its default, so the alarm list below
             ' skips the product.
@@ -147,14 +145,14 @@ connectEvteZo_Error:
 
         ' Types 1 to 20 index the wxType settings for sound and colours. Any other nonzero value,
         ' negative ones included, plays type 1's sound with default colours.
-        Select Case wxLastLocation
+        Select Case wxAlarmType
             Case 0 'Standard Background
                 txtAFOSDesc.ForeColor = Color.Black
                 txtAFOSDesc.BackColor = Color.White
             Case 1 To 20
-                playAlarm(wxLastLocation, wxAFOS)
-                txtAFOSDesc.ForeColor = Color.FromArgb(wxType(wxLastLocation).atColorFore)
-                txtAFOSDesc.BackColor = Color.FromArgb(wxType(wxLastLocation).atColorBack)
+                playAlarm(wxAlarmType, wxAFOS)
+                txtAFOSDesc.ForeColor = Color.FromArgb(wxType(wxAlarmType).atColorFore)
+                txtAFOSDesc.BackColor = Color.FromArgb(wxType(wxAlarmType).atColorBack)
             Case Else 'Standard Background
                 playAlarm(1, wxAFOS)
                 txtAFOSDesc.ForeColor = Color.Black
@@ -214,7 +212,7 @@ connectEvteZo_Error:
             End With
         End If
 
-        wxLastType = wxLastLocation
+        wxLastType = wxAlarmType
         wxLastDesc = wxDescription
 
         ' Products with an expiry are tracked as active alarms. A repeat is one with the same
@@ -246,7 +244,7 @@ connectEvteZo_Error:
                     .aaAFOSDesc = txtAFOSDesc.Text
                     .aaCounty = Split(wxUpdateAlarms, ";")
                     .aaExpireDate = wxExpireDate
-                    .aaType = wxLastLocation
+                    .aaType = wxAlarmType
                     .aaText = wxData
                 End With
 
@@ -360,8 +358,7 @@ procMessage_Error:
         ReDim wxAlarms(-1)
 
         rtxtMessage.WordWrap = gblWordWrap
-        Dim wxFont As New Font(rtxtMessage.Font.Name, gblFontSize, FontStyle.Regular)
-        rtxtMessage.Font = wxFont
+        rtxtMessage.Font = New Font(rtxtMessage.Font.Name, gblFontSize, FontStyle.Regular)
 
         ' No product is shown yet, so the first connect writes no label.
         wxLastType = -1
@@ -392,7 +389,7 @@ procMessage_Error:
                 WinSock.Disconnect()
             End If
         End If
-        connectEvtezo()
+        connectServer()
     End Sub
 
     Private Sub mnuSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSettings.Click
@@ -420,9 +417,9 @@ procMessage_Error:
     End Sub
 
     Private Sub mnuAlarms_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuAlarms.Click
-        Dim wxAlarms As New frmAlarms
-        wxAlarms.ShowDialog()
-        wxAlarms.Dispose()
+        Dim fAlarms As New frmAlarms
+        fAlarms.ShowDialog()
+        fAlarms.Dispose()
     End Sub
 
     Private Sub mnuRequest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRequest.Click
@@ -475,25 +472,25 @@ procMessage_Error:
             End If
         End If
 
-        connectEvtezo()
+        connectServer()
     End Sub
 
     Private Sub timActiveAlarm_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles timActiveAlarm.Tick
-        Dim NewarAlarms() As wxActiveAlarms
+        Dim keptAlarms() As wxActiveAlarms
         Dim wxTime As Integer
-        Dim CntrASold As Integer
+        Dim Cntr As Integer
 
-        Dim alarmsleft As Boolean = True
+        Dim noAlarmsLeft As Boolean = True
 
-        ' alarmsleft stays True only if no entry has a description. In that case the timer stops.
-        For CntrASold = 0 To UBound(wxAlarms)
-            If wxAlarms(CntrASold).aaAFOSDesc.Length > 0 Then
-                alarmsleft = False
+        ' noAlarmsLeft stays True only if no entry has a description. In that case the timer stops.
+        For Cntr = 0 To UBound(wxAlarms)
+            If wxAlarms(Cntr).aaAFOSDesc.Length > 0 Then
+                noAlarmsLeft = False
                 ' Entries are kept until more than 15 minutes past expiry. An expiry of 10:00 is
                 ' cleared at 10:16 but kept at 10:15.
-                wxTime = CInt(DateDiff(DateInterval.Minute, Now, wxAlarms(CntrASold).aaExpireDate))
+                wxTime = CInt(DateDiff(DateInterval.Minute, Now, wxAlarms(Cntr).aaExpireDate))
                 If wxTime < -15 Then
-                    With wxAlarms(CntrASold)
+                    With wxAlarms(Cntr)
                         .aaAFOS = String.Empty
                         .aaAFOSDesc = String.Empty
                         .aaCounty = New String(0) {}
@@ -503,22 +500,22 @@ procMessage_Error:
                 End If
             End If
         Next
-        If Not alarmsleft Then
-            NewarAlarms = New wxActiveAlarms() {}
+        If Not noAlarmsLeft Then
+            keptAlarms = New wxActiveAlarms() {}
 
             ' Cleared entries carry the 1999 date, so this pass removes them and keeps the others
             ' in order.
-            For CntrASold = 0 To UBound(wxAlarms)
-                If wxAlarms(CntrASold).aaExpireDate > #1/1/2000# Then
-                    ReDim Preserve NewarAlarms(UBound(NewarAlarms) + 1)
-                    NewarAlarms(UBound(NewarAlarms)) = wxAlarms(CntrASold)
+            For Cntr = 0 To UBound(wxAlarms)
+                If wxAlarms(Cntr).aaExpireDate > #1/1/2000# Then
+                    ReDim Preserve keptAlarms(UBound(keptAlarms) + 1)
+                    keptAlarms(UBound(keptAlarms)) = wxAlarms(Cntr)
                 End If
             Next
-            wxAlarms = NewarAlarms
-            NewarAlarms = Nothing
+            wxAlarms = keptAlarms
+            keptAlarms = Nothing
         End If
 
-        If alarmsleft Then
+        If noAlarmsLeft Then
             timActiveAlarm.Enabled = False
         End If
     End Sub
