@@ -15,7 +15,7 @@ Partial Class frmRequest
         Me.mnuRecent = New System.Windows.Forms.MenuItem
         Me.txtBox = New System.Windows.Forms.TextBox
         Me.txtProduct = New System.Windows.Forms.TextBox
-        Me.cmbRequest = New System.Windows.Forms.Button
+        Me.cmdRequest = New System.Windows.Forms.Button
         '
         'lblProduct
         '
@@ -54,16 +54,16 @@ Partial Class frmRequest
         Me.txtProduct.Size = New System.Drawing.Size(72, 22)
         Me.txtProduct.Text = ""
         '
-        'cmbRequest
+        'cmdRequest
         '
-        Me.cmbRequest.Location = New System.Drawing.Point(160, 8)
-        Me.cmbRequest.Size = New System.Drawing.Size(64, 20)
-        Me.cmbRequest.Text = "&Request"
+        Me.cmdRequest.Location = New System.Drawing.Point(160, 8)
+        Me.cmdRequest.Size = New System.Drawing.Size(64, 20)
+        Me.cmdRequest.Text = "&Request"
         '
         'frmRequest
         '
         Me.ControlBox = False
-        Me.Controls.Add(Me.cmbRequest)
+        Me.Controls.Add(Me.cmdRequest)
         Me.Controls.Add(Me.txtProduct)
         Me.Controls.Add(Me.txtBox)
         Me.Controls.Add(Me.lblProduct)
@@ -81,6 +81,6 @@ Partial Class frmRequest
 #End Region
 	Friend WithEvents mnuExit As System.Windows.Forms.MenuItem
 	Friend WithEvents txtProduct As System.Windows.Forms.TextBox
-	Friend WithEvents cmbRequest As System.Windows.Forms.Button
+	Friend WithEvents cmdRequest As System.Windows.Forms.Button
 	Friend WithEvents mnuRecent As System.Windows.Forms.MenuItem
 End Class

@@ -16,7 +16,7 @@ Public Class frmRequest
 
     End Sub
 
-	Private Sub cmbRequest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbRequest.Click
+	Private Sub cmdRequest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRequest.Click
 
         If Me.txtProduct.Text.Length > 0 Then
 
@@ -61,12 +61,9 @@ Public Class frmRequest
     End Sub
 
     Private Sub frmRequest_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim tmpFont As Font
-
         ' Apply the user's word wrap and font size settings, keeping the designer's font name.
         Me.txtBox.WordWrap = gblWordWrap
-        tmpFont = New Font(Me.txtBox.Font.Name, gblFontSize, FontStyle.Regular)
-        Me.txtBox.Font = tmpFont
+        Me.txtBox.Font = New Font(Me.txtBox.Font.Name, gblFontSize, FontStyle.Regular)
 
     End Sub
 

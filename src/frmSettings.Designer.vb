@@ -27,7 +27,7 @@ Partial Public Class frmSettings
     Friend WithEvents lblType As System.Windows.Forms.Label
     Friend WithEvents lblWave As System.Windows.Forms.Label
     Friend WithEvents txtWave As System.Windows.Forms.TextBox
-    Friend WithEvents cmbBrowse As System.Windows.Forms.Button
+    Friend WithEvents cmdBrowse As System.Windows.Forms.Button
     Friend WithEvents MainMenu1 As System.Windows.Forms.MainMenu
     Friend WithEvents cmdPlay As System.Windows.Forms.Button
     Friend WithEvents chkProductToWave As System.Windows.Forms.CheckBox
@@ -74,7 +74,7 @@ Partial Public Class frmSettings
         Me.lblColorFore = New System.Windows.Forms.Label()
         Me.chkProductToWave = New System.Windows.Forms.CheckBox()
         Me.cmdPlay = New System.Windows.Forms.Button()
-        Me.cmbBrowse = New System.Windows.Forms.Button()
+        Me.cmdBrowse = New System.Windows.Forms.Button()
         Me.txtWave = New System.Windows.Forms.TextBox()
         Me.lblWave = New System.Windows.Forms.Label()
         Me.lblType = New System.Windows.Forms.Label()
@@ -209,7 +209,7 @@ Partial Public Class frmSettings
         Me.tabAlarms.Controls.Add(Me.lblColorFore)
         Me.tabAlarms.Controls.Add(Me.chkProductToWave)
         Me.tabAlarms.Controls.Add(Me.cmdPlay)
-        Me.tabAlarms.Controls.Add(Me.cmbBrowse)
+        Me.tabAlarms.Controls.Add(Me.cmdBrowse)
         Me.tabAlarms.Controls.Add(Me.txtWave)
         Me.tabAlarms.Controls.Add(Me.lblWave)
         Me.tabAlarms.Controls.Add(Me.lblType)
@@ -264,11 +264,11 @@ Partial Public Class frmSettings
         Me.cmdPlay.Size = New System.Drawing.Size(56, 20)
         Me.cmdPlay.Text = "&Play"
         '
-        'cmbBrowse
+        'cmdBrowse
         '
-        Me.cmbBrowse.Location = New System.Drawing.Point(104, 56)
-        Me.cmbBrowse.Size = New System.Drawing.Size(56, 20)
-        Me.cmbBrowse.Text = "&Browse"
+        Me.cmdBrowse.Location = New System.Drawing.Point(104, 56)
+        Me.cmdBrowse.Size = New System.Drawing.Size(56, 20)
+        Me.cmdBrowse.Text = "&Browse"
         '
         'txtWave
         '

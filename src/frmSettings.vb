@@ -76,12 +76,9 @@ Partial Public Class frmSettings
 
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
         Dim ilLoop As Integer
-		Dim ilConfig As WxIni
-		Dim wsScreen As Font
+		Dim iniFile As WxIni
 
 
-		Dim iCurrentType As Integer
-		Dim b_Color As System.Drawing.Color
 		Dim ilNumber As Integer
 		Dim slNumber As Single
 
@@ -91,31 +88,28 @@ Partial Public Class frmSettings
 			Exit Sub
 		End If
 
-		ilConfig = New WxIni
+		iniFile = New WxIni
 
 		'   Check for changes to current type
-		iCurrentType = wsLastType
-		wsTempType(iCurrentType).atWave = txtWave.Text
-		wsTempType(iCurrentType).atStyle = cmbStyle.Text
-		wsTempType(iCurrentType).atAwipsWave = chkProductToWave.Checked
-		b_Color = lblBack.BackColor
-		wsTempType(iCurrentType).atColorBack = b_Color.ToArgb
-		b_Color = lblFore.BackColor
-		wsTempType(iCurrentType).atColorFore = b_Color.ToArgb
+		wsTempType(wsLastType).atWave = txtWave.Text
+		wsTempType(wsLastType).atStyle = cmbStyle.Text
+		wsTempType(wsLastType).atAwipsWave = chkProductToWave.Checked
+		wsTempType(wsLastType).atColorBack = lblBack.BackColor.ToArgb
+		wsTempType(wsLastType).atColorFore = lblFore.BackColor.ToArgb
 
         '- Save TCP Info
-		ilConfig.SaveSetting("WxMcliPda", "Settings", "TCPAddress", txtTcpAddress.Text)
-		ilConfig.SaveSetting("WxMcliPda", "Settings", "TCPPort", txtTcpPort.Text)
-		ilConfig.SaveSetting("WxMcliPda", "Settings", "TCPAddressBackup", txtTcpAddressBackup.Text)
-		ilConfig.SaveSetting("WxMcliPda", "Settings", "TCPPortBackup", txtTcpPortBackup.Text)
+		iniFile.SaveSetting("WxMcliPda", "Settings", "TCPAddress", txtTcpAddress.Text)
+		iniFile.SaveSetting("WxMcliPda", "Settings", "TCPPort", txtTcpPort.Text)
+		iniFile.SaveSetting("WxMcliPda", "Settings", "TCPAddressBackup", txtTcpAddressBackup.Text)
+		iniFile.SaveSetting("WxMcliPda", "Settings", "TCPPortBackup", txtTcpPortBackup.Text)
 
 
         '- Save ClientId
-		ilConfig.SaveSetting("WxMcliPda", "Settings", "ClientId", cmbClientId.Text.Trim)
+		iniFile.SaveSetting("WxMcliPda", "Settings", "ClientId", cmbClientId.Text.Trim)
 
 		'- Save Screen Info
-		ilConfig.SaveSetting("WxMcliPda", "Settings", "FontSize", cmbFontSize.Text)
-		ilConfig.SaveSetting("WxMcliPda", "Settings", "WordWrap", chkWordWrap.Checked.ToString)
+		iniFile.SaveSetting("WxMcliPda", "Settings", "FontSize", cmbFontSize.Text)
+		iniFile.SaveSetting("WxMcliPda", "Settings", "WordWrap", chkWordWrap.Checked.ToString)
 
 		'- Save Alarm Info
 		
@@ -123,12 +117,10 @@ Partial Public Class frmSettings
             ' Edits reach wxType only here, so Exit leaves wxType unchanged.
             wxType(ilLoop) = wsTempType(ilLoop)
 
-			iCurrentType = ilLoop
-
 			' Seven pipe-separated fields: wave, style, popup, on top, fore colour, back colour,
 			' product-to-wave. Popup and on top are not edited here and are written as held in
 			' wxType. Colours are signed ARGB integers, e.g. opaque white is -1.
-			ilConfig.SaveSetting("WxMcliPda", "Settings", "Alarm Type " & ilLoop, Trim$(wxType(iCurrentType).atWave) & "|" & wxType(iCurrentType).atStyle & "|" & wxType(iCurrentType).atPopUp.ToString & "|" & wxType(iCurrentType).atOnTop.ToString & "|" & wxType(iCurrentType).atColorFore.ToString & "|" & wxType(iCurrentType).atColorBack.ToString & "|" & wxType(iCurrentType).atAwipsWave.ToString)
+			iniFile.SaveSetting("WxMcliPda", "Settings", "Alarm Type " & ilLoop, Trim$(wxType(ilLoop).atWave) & "|" & wxType(ilLoop).atStyle & "|" & wxType(ilLoop).atPopUp.ToString & "|" & wxType(ilLoop).atOnTop.ToString & "|" & wxType(ilLoop).atColorFore.ToString & "|" & wxType(ilLoop).atColorBack.ToString & "|" & wxType(ilLoop).atAwipsWave.ToString)
 
 		Next ilLoop
 
@@ -145,8 +137,7 @@ Partial Public Class frmSettings
         '- Set WordWrap property for Messaging List
         If gfOwnerForm IsNot Nothing Then
             gfOwnerForm.rtxtMessage.WordWrap = gblWordWrap
-            wsScreen = New Font(gfOwnerForm.rtxtMessage.Font.Name, gblFontSize, FontStyle.Regular)
-            gfOwnerForm.rtxtMessage.Font = wsScreen
+            gfOwnerForm.rtxtMessage.Font = New Font(gfOwnerForm.rtxtMessage.Font.Name, gblFontSize, FontStyle.Regular)
         End If
         Close()
     End Sub
@@ -157,35 +148,25 @@ Partial Public Class frmSettings
     ''' lose them and overwrite the new type with the old screen values.
     ''' </summary>
     Private Sub txtType_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtType.ValueChanged
-        Dim ilCurrentType As Integer
-        Dim b_Color As System.Drawing.Color
-        Dim i As Integer
-
         '   Check for changes to current type
-        i = wsLastType
-
-        wsTempType(i).atWave = txtWave.Text
-        wsTempType(i).atStyle = cmbStyle.Text
-        wsTempType(i).atAwipsWave = chkProductToWave.Checked
-        b_Color = lblBack.BackColor
-        wsTempType(i).atColorBack = b_Color.ToArgb
-        b_Color = lblFore.BackColor
-        wsTempType(i).atColorFore = b_Color.ToArgb
+        wsTempType(wsLastType).atWave = txtWave.Text
+        wsTempType(wsLastType).atStyle = cmbStyle.Text
+        wsTempType(wsLastType).atAwipsWave = chkProductToWave.Checked
+        wsTempType(wsLastType).atColorBack = lblBack.BackColor.ToArgb
+        wsTempType(wsLastType).atColorFore = lblFore.BackColor.ToArgb
 		wsLastType = CInt(txtType.Value)
 
 		'   Grab data from wsTempType and fill Forms
-		ilCurrentType = wsLastType
-
-		txtWave.Text = wsTempType(ilCurrentType).atWave
-		cmbStyle.Text = wsTempType(ilCurrentType).atStyle
-		chkProductToWave.Checked = wsTempType(ilCurrentType).atAwipsWave
-		lblBack.BackColor = System.Drawing.Color.FromArgb(wsTempType(ilCurrentType).atColorBack)
-		lblFore.BackColor = System.Drawing.Color.FromArgb(wsTempType(ilCurrentType).atColorFore)
+		txtWave.Text = wsTempType(wsLastType).atWave
+		cmbStyle.Text = wsTempType(wsLastType).atStyle
+		chkProductToWave.Checked = wsTempType(wsLastType).atAwipsWave
+		lblBack.BackColor = System.Drawing.Color.FromArgb(wsTempType(wsLastType).atColorBack)
+		lblFore.BackColor = System.Drawing.Color.FromArgb(wsTempType(wsLastType).atColorFore)
 
 	End Sub
 
 
-    Private Sub cmbBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbBrowse.Click
+    Private Sub cmdBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBrowse.Click
         Dim wsOpenFileDialog As OpenFileBrowser
         Dim wsResult As System.Windows.Forms.DialogResult
 
@@ -205,7 +186,7 @@ Partial Public Class frmSettings
 	End Sub
 
     Private Sub cmdPlay_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPlay.Click
-        If txtWave.Text.Length > 0 Then PlaySound(txtWave.Text, IntPtr.Zero, 131073)
+        If txtWave.Text.Length > 0 Then PlaySound(txtWave.Text, IntPtr.Zero, SND_FILENAME Or SND_ASYNC)
     End Sub
 
     Private Sub cmdColorFore_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdColorFore.Click

@@ -29,8 +29,7 @@ Partial Public Class frmText
         Me.txtBox.WordWrap = gblWordWrap
 
         ' Keeps the designer's font face and takes only the size from gblFontSize.
-        Dim fontX As Font = New Font(Me.txtBox.Font.Name, CType(gblFontSize, Single), FontStyle.Regular)
-        Me.txtBox.Font = fontX
+        Me.txtBox.Font = New Font(Me.txtBox.Font.Name, gblFontSize, FontStyle.Regular)
     End Sub
 
     Private Sub cmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExit.Click

@@ -43,16 +43,16 @@ Public Class NetworkTests
 
         fMain.mnuRequest.PerformClick()
         fRequest.txtProduct.Text = "abc"
-        fRequest.cmbRequest.PerformClick()
+        fRequest.cmdRequest.PerformClick()
         Assert.Equal("You are not connected to the Weather Message server.", fRequest.txtBox.Text)
 
         fMain.mnuConnect.PerformClick()
         lServer.Accept()
         WaitFor(Function() fMain.WinSock.Connected)
         fRequest.txtProduct.Text = ""
-        fRequest.cmbRequest.PerformClick()
+        fRequest.cmdRequest.PerformClick()
         fRequest.txtProduct.Text = " abc "
-        fRequest.cmbRequest.PerformClick()
+        fRequest.cmdRequest.PerformClick()
         Assert.Equal("Requesting  abc ", fRequest.txtBox.Text)
         Assert.Equal("PABC", lServer.NextFrame())
 
